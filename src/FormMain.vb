@@ -126,10 +126,10 @@ Public Class FormMain
       Next
 
       For Each item As String In StageList
-        ' Index is the row's position in the file, not the number in its first column. Row order
-        ' alone decides the stage, and a repeated first column always resolves to its first row.
+        ' The first column is the stage number; a repeated first column always resolves to its
+        ' first row.
         Dim Index As Integer = Array.IndexOf(StageList.ToArray, item)
-        ChallengeTimes(Index) = TimesList(Index)
+        ChallengeTimes(CInt(item) - 1) = TimesList(Index)
       Next item
 
       ' チャレンジした回数を表示

@@ -853,7 +853,7 @@ Public Class FormStage
                     ' the mark.
                     Threading.Thread.Sleep(800)
                     PicQuestionArea.SizeMode = PictureBoxSizeMode.Zoom
-                    PicQuestionArea.Image = Image.FromFile(Application.StartupPath & "\Parts\maru.jpg")
+                    PicQuestionArea.Image = Image.FromFile(Application.StartupPath & "/Parts/maru.jpg")
                     Marutsuke.Play()
                     Marutsuke.Dispose()
                 End If
