@@ -897,7 +897,10 @@ Public Class FormStage
                             Me.Close()
                             FormMain.Show()
                         Else
-                            FormMain.Close()
+                            ' Mono does not close the main form while this dialog is up, so this closes
+                            ' first and the main form once the dialog has returned.
+                            Me.Close()
+                            FormMain.BeginInvoke(New MethodInvoker(AddressOf FormMain.Close))
                         End If
 
                     End With
