@@ -6,8 +6,8 @@ Imports System.Runtime.ExceptionServices
 
 ''' <summary>
 ''' Runs the program's windows for the tests on one long-lived thread, as the program runs on its one
-''' UI thread: App.Forms and App.Application belong to a thread, and App.Settings saves on the Shutdown of
-''' the first thread that reads it.
+''' UI thread: My.Forms and My.Application belong to a thread, and My.Settings saves on the Shutdown
+''' of the first thread that reads it.
 ''' </summary>
 Friend Module Ui
     Private ReadOnly Jobs As New BlockingCollection(Of Action)
@@ -32,7 +32,7 @@ Friend Module Ui
     ''' <summary>
     ''' Writes the data files (Nothing deletes one), starts the program as its start command does
     ''' (My.Application → FormMain), runs Act once the main window shows, and returns when the program
-    ''' has ended; a failure inside fails the test.
+    ''' has ended, by Act's 閉じる or by itself; a failure inside fails the test.
     ''' </summary>
     Sub StartProgram(ChallengeTimes As String, Result As String, Act As Action(Of FormMain))
         WriteData("ChallengeTimes.txt", ChallengeTimes)
