@@ -2,8 +2,6 @@
 ''' The main window's jobs: start, the 設定, ファイル, 成績 and ヘルプ menus.
 ''' </summary>
 Public Class MainWindowTests
-    Private Const Zeros As String = "1,0" & vbLf & "2,0" & vbLf & "3,0" & vbLf & "4,0" & vbLf & "5,0" & vbLf
-
     Private Shared Function Marks(Main As FormMain) As String()
         Return Field(Of Label())(Main, "LblChallengeCount").Select(Function(L) L.Text).ToArray()
     End Function

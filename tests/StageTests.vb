@@ -2,8 +2,6 @@
 ''' Playing a stage through FormMain and FormStage, with answers typed on the number pads.
 ''' </summary>
 Public Class StageTests
-    Private Const Zeros As String = "1,0" & vbLf & "2,0" & vbLf & "3,0" & vbLf & "4,0" & vbLf & "5,0" & vbLf
-
     ''' <summary>The answer boxes of a step and what each holds, from HowToCalc's right answer.</summary>
     Private Shared Function Boxes(Answer As String) As Dictionary(Of String, String)
         Dim Names() As String = {"Co"}

@@ -14,6 +14,9 @@ Friend Module Ui
     Private ReadOnly Worker As Thread = StartWorker()
     Private Failure As ExceptionDispatchInfo
 
+    ''' <summary>ChallengeTimes.txt as 成績のクリア writes it: no try at any stage.</summary>
+    Friend Const Zeros As String = "1,0" & vbLf & "2,0" & vbLf & "3,0" & vbLf & "4,0" & vbLf & "5,0" & vbLf
+
     ''' <summary>The program's data folder, Application.StartupPath\Parts.</summary>
     Friend ReadOnly PartsDir As String = Path.Combine(Application.StartupPath, "Parts")
 
