@@ -25,6 +25,8 @@ Public Class FractionOnlyBuildPaintData
     Private Const EqAlign As String = "$"
     Private Const EqSp As String = "?"
     Private Const MeF As String = "MeF"
+    ' A private-use character, which no advice text holds, so a literal "%" is left as it is.
+    Private Const HiddenBar As String = ChrW(&HE000)
 
     Private Const LBar As String = "╶"
     Private Const MBar As String = "─"
@@ -105,10 +107,10 @@ Public Class FractionOnlyBuildPaintData
     '2/3+1 => [2/3]+1
     Private Function SquareBracketIn(ByVal Formula As String) As String
 
-        ' Already bracketed "]/[" pairs are hidden as "%" so the scan below does not wrap them
-        ' again, and are restored at the end.
+        ' Already bracketed "]/[" pairs are hidden as HiddenBar so the scan below does not wrap
+        ' them again, and are restored at the end.
         If Formula.Contains("]/[") Then
-            Formula = Formula.Replace("]/[", "%")
+            Formula = Formula.Replace("]/[", HiddenBar)
         End If
 
         ' A numerator or denominator is a run of digits and colour markers; any other character
@@ -149,8 +151,8 @@ Public Class FractionOnlyBuildPaintData
             ' this fraction.
             i += 2
         Loop
-        If Formula.Contains("%") Then
-            Formula = Formula.Replace("%", "/")
+        If Formula.Contains(HiddenBar) Then
+            Formula = Formula.Replace(HiddenBar, "/")
         End If
         Return Formula
 
@@ -162,7 +164,8 @@ Public Class FractionOnlyBuildPaintData
         Dim NewS As New List(Of String)
         For Each Word As String In Sentence
             If Word.Contains(Chr(13)) Then
-                Dim Arr() As String = Word.Split(Chr(13))
+                ' A trailing or doubled CR would leave an empty row, which InsertData cannot draw.
+                Dim Arr() As String = Word.Split(New Char() {Chr(13)}, StringSplitOptions.RemoveEmptyEntries)
                 For Each aChar As String In Arr
                     NewS.Add(aChar)
                 Next

@@ -66,5 +66,9 @@ Public Class RuleTests
         Assert.Equal({"2@ð@32", "╶@ð@43", "─@ð@43", "╴@ð@43", "3@ð@54", "×@ð@43", "5@ð@43", "=@ð@43",
                       "2@ð@32", "×@ð@32", "5@ó@32", "╶@ð@43", "─@ð@43", "─@ð@43", "─@ð@43", "╴@ð@43", "3@ð@54"}, Text)
         Assert.Equal({"6", "6"}, {Records(1)(0)(3), Records(1)(4)(3)})
+        'A literal "%" is drawn as it is, and a trailing or doubled CR leaves no empty row.
+        Rows = New FractionOnlyBuildPaintData(New List(Of String) From {"①50%の1/2" & vbCr & vbCr & "=1/4" & vbCr}).Result()
+        Assert.Equal(2, Rows.Count)
+        Assert.Contains("#%@", Rows(0))
     End Sub
 End Class
