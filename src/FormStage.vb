@@ -1098,6 +1098,7 @@ Public Class FormStage
                 If Lbl.Tag IsNot "Line" AndAlso Lbl.Tag IsNot "Sign" AndAlso Lbl.Tag IsNot "Equal" Then
                     Lbl.Tag = "Useless"
                     Lbl.BorderStyle = BorderStyle.None
+                    RemoveHandler Lbl.MouseClick, AddressOf LblMouseClick
                 End If
             End If
         Next
@@ -1165,9 +1166,11 @@ Public Class FormStage
     ''' <param name="Formula">演算結果式</param>
     Private Sub PutReductionMarks(Formula As String)
 
+        ' DiscardLabelEx has just marked the earlier rows "Useless", so only the row just settled
+        ' is tagged, though earlier rows hold labels of the same names.
         Dim Labels As New List(Of Label)
         For Each Ct As Control In PicQuestionArea.Controls
-            If TypeOf Ct Is Label Then
+            If TypeOf Ct Is Label AndAlso Ct.Tag IsNot "Useless" Then
                 Dim Lbl As Label = DirectCast(Ct, Label)
                 Labels.Add(Lbl)
             End If

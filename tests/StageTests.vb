@@ -35,6 +35,11 @@ Public Class StageTests
         Assert.False(Stage.BtnNext.Enabled)
     End Sub
 
+    ''' <summary>The labels that PutReductionMarks tagged, which a click opens FormSK2 on.</summary>
+    Private Shared Function Framed(Stage As FormStage) As List(Of Label)
+        Return Stage.PicQuestionArea.Controls.OfType(Of Label)().Where(Function(L) "CanBeReduced".Equals(L.Tag)).ToList()
+    End Function
+
     <Theory>
     <InlineData(1, True, True)>
     <InlineData(2, False, False)>
@@ -92,28 +97,69 @@ Public Class StageTests
         Assert.Equal(Zeros.Replace(StageNumber & ",0", StageNumber & ",1"), ReadData("ChallengeTimes.txt"))
     End Sub
 
-    <Fact>
-    Public Sub SecondPadWritesIntoAFramedReducibleNumber()
+    ''' <summary>Opens stage 2 from the main window, runs Act on it, then closes the stage and the program.</summary>
+    Private Shared Sub InStageTwo(Act As Action(Of FormMain, FormStage))
         StartProgram(Zeros, Nothing,
             Sub(Main)
                 Dim Stage As FormStage = App.Forms.FormStage
                 WhenShown(Stage,
                     Sub()
-                        Stage.BtnQuestion.PerformClick()
-                        Dim First As String = New HowToCalc(Main.Question(0)).ResultRightAnswer()(0)
-                        NextStep(Stage, 1)
-                        Fill(Stage, First, False)
-                        Stage.BtnJudge.PerformClick()
-                        NextStep(Stage, 2)
-                        Dim Framed = Stage.PicQuestionArea.Controls.OfType(Of Label)().Where(Function(L) "CanBeReduced".Equals(L.Tag)).ToList()
-                        Assert.Equal({"Deno", "NumeB"}, Framed.Select(Function(L) L.Name).OrderBy(Function(N) N))
-                        Assert.All(Framed, Sub(L) Assert.Equal(BorderStyle.FixedSingle, L.BorderStyle))
-                        TypeWithPad(App.Forms.FormSK2, Framed(0), "3")
-                        Assert.Equal("3", Framed(0).Text)
+                        Act(Main, Stage)
                         Stage.Close()
                     End Sub)
                 Click(Main.Controls.Find("Label1", True).Single())
                 Main.閉じるCTSMI.PerformClick()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SecondPadWritesIntoAFramedReducibleNumber()
+        InStageTwo(
+            Sub(Main, Stage)
+                Stage.BtnQuestion.PerformClick()
+                Dim First As String = New HowToCalc(Main.Question(0)).ResultRightAnswer()(0)
+                NextStep(Stage, 1)
+                Fill(Stage, First, False)
+                Stage.BtnJudge.PerformClick()
+                NextStep(Stage, 2)
+                Dim Marks = Framed(Stage)
+                Assert.Equal({"Deno", "NumeB"}, Marks.Select(Function(L) L.Name).OrderBy(Function(N) N))
+                Assert.All(Marks, Sub(L) Assert.Equal(BorderStyle.FixedSingle, L.BorderStyle))
+                TypeWithPad(App.Forms.FormSK2, Marks(0), "3")
+                Assert.Equal("3", Marks(0).Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OnlyTheLatestRowKeepsReductionMarks()
+        InStageTwo(
+            Sub(Main, Stage)
+                'Both of its first two steps reduce, and their rows hold boxes of the same names.
+                Main.Question(0) = "2/4×6"
+                Stage.BtnQuestion.PerformClick()
+                Dim Answers = New HowToCalc("2/4×6").ResultRightAnswer()
+                NextStep(Stage, 1)
+                Fill(Stage, Answers(0), False)
+                Stage.BtnJudge.PerformClick()
+                NextStep(Stage, 2)
+                Dim FirstRow = Framed(Stage)
+                Fill(Stage, Answers(1), False)
+                Stage.BtnJudge.PerformClick()
+                NextStep(Stage, 3)
+                Dim SecondRow = Framed(Stage)
+                Assert.Equal({"Deno", "NumeA"}, SecondRow.Select(Function(L) L.Name).OrderBy(Function(N) N))
+                Assert.Empty(FirstRow.Intersect(SecondRow))
+                Assert.All(FirstRow, Sub(L) Assert.Equal(BorderStyle.None, L.BorderStyle))
+                TypeWithPad(App.Forms.FormSK2, SecondRow(0), "1")
+                Assert.Equal("1", SecondRow(0).Text)
+                Dim Opened As Integer
+                WhenShown(App.Forms.FormSK2, Sub()
+                                                 Opened += 1
+                                                 App.Forms.FormSK2.Close()
+                                             End Sub)
+                Click(FirstRow(0))
+                Assert.Equal(0, Opened)
+                App.Forms.FormSK2 = Nothing
             End Sub)
     End Sub
 End Class
