@@ -141,14 +141,19 @@ Public Class FormMain
     With DirectCast(sender, Label)
       .Cursor = System.Windows.Forms.Cursors.Hand
       .ForeColor = Color.Blue                                             '文字色を青色にする
+      Dim OldFont As Font = .Font
       .Font = New Font(.Font, FontStyle.Bold)                             '太字にする
+      ' The first hover finds the group box's font, which stays in use.
+      If OldFont IsNot GBox.Font Then OldFont.Dispose()
     End With
   End Sub
 
   Private Sub Label_MouseLeave(sender As Object, e As System.EventArgs)
     With DirectCast(sender, Label)
       .ForeColor = SystemColors.ControlText                               '黒にする
+      Dim OldFont As Font = .Font
       .Font = New Font(.Font, FontStyle.Regular)                          '通常にする
+      If OldFont IsNot GBox.Font Then OldFont.Dispose()
     End With
   End Sub
 

@@ -316,7 +316,7 @@ Public Class FormStage
             End If
         Next
         For Each CT As Label In DiscardControls
-            PicQuestionArea.Controls.Remove(CT)
+            CT.Dispose()
         Next
 
         'アドバイスの履歴や描画データを削除
@@ -1003,6 +1003,7 @@ Public Class FormStage
             Next
 
         Next
+        f.Dispose()
 
     End Sub
 

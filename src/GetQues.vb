@@ -145,7 +145,7 @@ Public Class GetQues3
         Next
 
         For i = 0 To 3
-            random3 = random1.Next(0, 4 - i)
+            random3 = random1.Next(0, 5 - i)
             ListTemp.Add(Question(random3))
             Question.RemoveAt(random3)
         Next

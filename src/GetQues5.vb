@@ -16,7 +16,7 @@ Public Class GetQues5
         Dim BasicQB As New List(Of String)
         Dim Extend As New List(Of String)
 
-        For N1 As Integer = 1 To 25
+        For N1 As Integer = 1 To 80
             For D1 As Integer = 3 To 25
                 For D2 As Integer = 3 To 100
                     Dim LD As Integer = N1

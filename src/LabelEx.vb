@@ -40,6 +40,7 @@ Public Class LabelEx
                     With Me
                         g.DrawRectangle(p, 0, 0, .Width - 1, .Height - 1)
                     End With
+                    p.Dispose()
                 Else
                     ControlPaint.DrawVisualStyleBorder(g, New Rectangle(0, 0, Me.Width - 1, Me.Height - 1))
                 End If
