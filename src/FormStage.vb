@@ -534,7 +534,7 @@ Public Class FormStage
             ' SendToBack keeps the "=" beneath the boxes that may overlap it.
             .SendToBack()
             .TextAlign = ContentAlignment.MiddleCenter
-            .Font = New Font("メイリオ", 16)
+            .Font = SFnt
             .Text = "="
             .Tag = "Equal"
         End With
@@ -1241,11 +1241,11 @@ Public Class FormStage
 #Region "分数×整数の設定処理"
     Private Sub SetFractionMultInteger(Formula As String, YL As Integer)
         Dim q As String() = Formula.Split("×"c)
-        Dim bunsuuBunO As String = q(0)
-        Dim seikei As Integer = CInt(q(1))
+        Dim Bunsuu As String = q(0)
+        Dim Seisuu As Integer = CInt(q(1))
 
         '分数パラメータセット
-        SetFraction(bunsuuBunO, YL, "A")
+        SetFraction(Bunsuu, YL, "A")
 
         '記号「×」設定
         Dim KigouA As New Label
@@ -1274,7 +1274,7 @@ Public Class FormStage
             .Location = New Point(NextXL, YL)
             ' Widths exist only for one to three digits. A longer integer keeps the label's
             ' default size, and NextXL does not advance.
-            Select Case CStr(seikei).Length
+            Select Case CStr(Seisuu).Length
                 Case 1
                     .Size = New Size(WS, HS)
                 Case 2
@@ -1285,12 +1285,12 @@ Public Class FormStage
             .CustomBorderColor = Color.Cyan
             .Font = NFnt
             .TextAlign = ContentAlignment.MiddleCenter
-            .Text = CStr(seikei)
+            .Text = CStr(Seisuu)
             .Tag = "IntegerA"
             .Name = "IntegerA"
         End With
 
-        Select Case CStr(seikei).Length
+        Select Case CStr(Seisuu).Length
             Case 1
                 NextXL += WS
             Case 2
@@ -1483,11 +1483,11 @@ Public Class FormStage
 #Region "分数÷整数の設定処理"
     Private Sub SetFractionDivInteger(Formula As String, YL As Integer)
         Dim q As String() = Formula.Split("÷"c)
-        Dim bunsuuBunO As String = q(0)
-        Dim seikei As Integer = CInt(q(1))
+        Dim Bunsuu As String = q(0)
+        Dim Seisuu As Integer = CInt(q(1))
 
         '分数パラメータセット
-        SetFraction(bunsuuBunO, YL, "A")
+        SetFraction(Bunsuu, YL, "A")
 
         '記号「÷」設定
         Dim KigouA As New Label
@@ -1495,7 +1495,7 @@ Public Class FormStage
         Dim Margin = 4
         Dim Txb As LabelEx
 
-        NextXL += 4
+        NextXL += Margin
         With KigouA
             .AutoSize = False
             .Location = New Point(NextXL, YL)
@@ -1513,7 +1513,7 @@ Public Class FormStage
         With Txb
             .AutoSize = False
             .Location = New Point(NextXL, YL)
-            Select Case CStr(seikei).Length
+            Select Case CStr(Seisuu).Length
                 Case 1
                     .Size = New Size(WS, HS)
                 Case 2
@@ -1524,12 +1524,12 @@ Public Class FormStage
             .CustomBorderColor = Color.Cyan
             .Font = NFnt
             .TextAlign = ContentAlignment.MiddleCenter
-            .Text = CStr(seikei)
+            .Text = CStr(Seisuu)
             .Tag = "IntegerA"
             .Name = "IntegerA"
         End With
 
-        Select Case CStr(seikei).Length
+        Select Case CStr(Seisuu).Length
             Case 1
                 NextXL += WS
             Case 2
@@ -1666,8 +1666,8 @@ Public Class FormStage
             NextXL -= 0
         End If
         Dim Seisuu As String = "" '整数
-        Dim Seisuu2 As String = "" '分子
-        Dim Seisuu3 As String = "" '分母
+        Dim Bunshi As String = "" '分子
+        Dim Bunbo As String = "" '分母
 
         Dim Labels(2) As LabelEx
 
@@ -1696,12 +1696,12 @@ Public Class FormStage
             Seisuu = Fraction.Substring(0, index)
             Fraction = Fraction.Replace(Seisuu & "&", "")
             index = Fraction.IndexOf("/")
-            Seisuu2 = Fraction.Substring(0, index)
-            Seisuu3 = Fraction.Substring(index + 1)
+            Bunshi = Fraction.Substring(0, index)
+            Bunbo = Fraction.Substring(index + 1)
         ElseIf Not Fraction.Contains("&") AndAlso Fraction.Contains("/") Then
             index = Fraction.IndexOf("/")
-            Seisuu2 = Fraction.Substring(0, index)
-            Seisuu3 = Fraction.Substring(index + 1)
+            Bunshi = Fraction.Substring(0, index)
+            Bunbo = Fraction.Substring(index + 1)
         ElseIf Not Fraction.Contains("&") AndAlso Not Fraction.Contains("/") Then
             Seisuu = Fraction
         End If
@@ -1709,7 +1709,7 @@ Public Class FormStage
         '分数パラメータセット
 
         '整数有り・一桁（〇/△）
-        If Seisuu <> String.Empty AndAlso Seisuu2.Length = 1 AndAlso Seisuu3.Length = 1 Then
+        If Seisuu <> String.Empty AndAlso Bunshi.Length = 1 AndAlso Bunbo.Length = 1 Then
             With Labels(0)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL)
@@ -1723,14 +1723,14 @@ Public Class FormStage
             With Labels(1)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += WS
@@ -1738,7 +1738,7 @@ Public Class FormStage
 
         '整数有り・上二桁（〇/□）
         Dim MarginX = (WW - WS) \ 2
-        If Seisuu <> String.Empty AndAlso Seisuu2.Length = 1 AndAlso Seisuu3.Length = 2 Then
+        If Seisuu <> String.Empty AndAlso Bunshi.Length = 1 AndAlso Bunbo.Length = 2 Then
             With Labels(0)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL)
@@ -1750,21 +1750,21 @@ Public Class FormStage
             With Labels(1)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL + MarginX, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += WW
         End If
 
         '整数有り・上二桁（□/〇）
-        If Seisuu <> String.Empty AndAlso Seisuu2.Length = 2 AndAlso Seisuu3.Length = 1 Then
+        If Seisuu <> String.Empty AndAlso Bunshi.Length = 2 AndAlso Bunbo.Length = 1 Then
             With Labels(0)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL)
@@ -1776,21 +1776,21 @@ Public Class FormStage
             With Labels(1)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL + MarginX, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += WW
         End If
 
         '整数有り・上二桁（□/□）
-        If Seisuu <> String.Empty AndAlso Seisuu2.Length = 2 AndAlso Seisuu3.Length = 2 Then
+        If Seisuu <> String.Empty AndAlso Bunshi.Length = 2 AndAlso Bunbo.Length = 2 Then
             With Labels(0)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL)
@@ -1802,86 +1802,86 @@ Public Class FormStage
             With Labels(1)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += WW
         End If
 
         '整数なし・一桁（〇/△）
-        If Seisuu = String.Empty AndAlso Seisuu2.Length = 1 AndAlso Seisuu3.Length = 1 Then
+        If Seisuu = String.Empty AndAlso Bunshi.Length = 1 AndAlso Bunbo.Length = 1 Then
             With Labels(1)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += WS
         End If
 
         '整数なし・下二桁（〇/□）
-        If Seisuu = String.Empty AndAlso Seisuu2.Length = 1 AndAlso Seisuu3.Length = 2 Then
+        If Seisuu = String.Empty AndAlso Bunshi.Length = 1 AndAlso Bunbo.Length = 2 Then
             With Labels(1)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL + MarginX, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += 2 * WS
         End If
 
         '整数なし・上二桁（□/〇）
-        If Seisuu = String.Empty AndAlso Seisuu2.Length = 2 AndAlso Seisuu3.Length = 1 Then
+        If Seisuu = String.Empty AndAlso Bunshi.Length = 2 AndAlso Bunbo.Length = 1 Then
             With Labels(1)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL + MarginX, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += 2 * WS
         End If
 
         '整数なし・二桁（□/□）
-        If Seisuu = String.Empty AndAlso Seisuu2.Length = 2 AndAlso Seisuu3.Length = 2 Then
+        If Seisuu = String.Empty AndAlso Bunshi.Length = 2 AndAlso Bunbo.Length = 2 Then
             With Labels(1)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += 2 * WS
@@ -1889,47 +1889,47 @@ Public Class FormStage
 
         '整数なし・下三桁（〇/■）
         Dim Margin As Integer
-        If Seisuu = String.Empty AndAlso Seisuu2.Length = 1 AndAlso Seisuu3.Length = 3 Then
+        If Seisuu = String.Empty AndAlso Bunshi.Length = 1 AndAlso Bunbo.Length = 3 Then
             ' This centres one digit over a three-digit denominator: (52 - 28) \ 2 = 12. Two
             ' digits get (52 - 42) \ 2 = 5.
             Margin = (WT - WS) \ 2
             With Labels(1)
                 .Size = New Size(WS, HS)
                 .Location = New Point(NextXL + Margin, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WT, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += (3 * WS)
         End If
 
         '整数なし・下三桁（□/■）
-        If Seisuu = String.Empty AndAlso Seisuu2.Length = 2 AndAlso Seisuu3.Length = 3 Then
+        If Seisuu = String.Empty AndAlso Bunshi.Length = 2 AndAlso Bunbo.Length = 3 Then
             Margin = (WT - WW) \ 2
             With Labels(1)
                 .Size = New Size(WW, HS)
                 .Location = New Point(NextXL + Margin, YL - HS \ 2)
-                .Text = Seisuu2
+                .Text = Bunshi
                 .Name = "Nume" & Suffix
             End With
 
             With Labels(2)
                 .Size = New Size(WT, HS)
                 .Location = New Point(NextXL, YL + HS \ 2)
-                .Text = Seisuu3
+                .Text = Bunbo
                 .Name = "Deno" & Suffix
             End With
             NextXL += (3 * WS)
         End If
 
         '整数あり・分数なし
-        If Seisuu <> String.Empty AndAlso Seisuu2 = String.Empty AndAlso Seisuu3 = String.Empty Then
+        If Seisuu <> String.Empty AndAlso Bunshi = String.Empty AndAlso Bunbo = String.Empty Then
             With Labels(0)
                 If Seisuu.Length = 1 Then
                     .Size = New Size(WS, HS)
@@ -1949,7 +1949,7 @@ Public Class FormStage
 
         ' The bar width follows the widest digit count: three-digit denominator, then any
         ' two-digit part, then one digit each. A whole number with no fraction gets no bar.
-        If Seisuu3.Length = 3 Then '分母三桁
+        If Bunbo.Length = 3 Then '分母三桁
             With Line
                 .AutoSize = False
                 .Width = WT - 1
@@ -1963,14 +1963,14 @@ Public Class FormStage
             ' NextXL is reset from the end of the bar, replacing the increments made above, so the
             ' next part starts 1 px before the bar's right end.
             NextXL = Line.Location.X + Line.Width - 1
-        ElseIf Seisuu3.Length <> 3 AndAlso (Seisuu2.Length = 2 OrElse Seisuu3.Length = 2) Then '分子分母いずれかの二桁
+        ElseIf Bunbo.Length <> 3 AndAlso (Bunshi.Length = 2 OrElse Bunbo.Length = 2) Then '分子分母いずれかの二桁
             With Line
                 .AutoSize = False
                 .Width = WW - 1
                 .Height = 2
                 .BorderStyle = BorderStyle.FixedSingle
                 .BackColor = Color.Black
-                If Seisuu2.Length = 2 Then
+                If Bunshi.Length = 2 Then
                     .Location = New Point(Labels(1).Location.X, Labels(1).Location.Y + HS - 1)
                 Else
                     .Location = New Point(Labels(2).Location.X, Labels(2).Location.Y - 1)
@@ -1979,7 +1979,7 @@ Public Class FormStage
                 .Tag = "Line"
             End With
             NextXL = Line.Location.X + Line.Width - 1
-        ElseIf Seisuu3.Length <> 3 AndAlso Seisuu2.Length = 1 AndAlso Seisuu3.Length = 1 Then
+        ElseIf Bunbo.Length <> 3 AndAlso Bunshi.Length = 1 AndAlso Bunbo.Length = 1 Then
             With Line
                 .AutoSize = False
                 .Width = WS - 1
