@@ -592,8 +592,7 @@ Public Class FormStage
 
         For Each Ct As Control In PicQuestionArea.Controls
             If TypeOf Ct Is LabelEx Then
-                Dim Lbl As LabelEx = DirectCast(Ct, LabelEx)
-                Labels.Add(Lbl)
+                Labels.Add(DirectCast(Ct, LabelEx))
             End If
         Next
 
@@ -603,8 +602,7 @@ Public Class FormStage
 
         For Each ct As Control In PicQuestionArea.Controls
             If TypeOf ct Is Label Then
-                Dim Label As Label = DirectCast(ct, Label)
-                TextLabels.Add(Label)
+                TextLabels.Add(DirectCast(ct, Label))
             End If
         Next
 
@@ -622,9 +620,8 @@ Public Class FormStage
         Next
 
         'アドバイス描画データ用変数
-        Dim Marker As String = "" '行頭の文字
         ' 9312 is U+2460, a circled digit one. Phase 1 gets ①, phase 2 gets ②, and so on.
-        Marker = ChrW(9312 + Phase - 1)
+        Dim Marker As String = ChrW(9312 + Phase - 1) '行頭の文字
         ' Advice accumulates. Each step appends its line, and the paint data is rebuilt from all
         ' lines so far.
         ThisAdvice.Add(Marker & Advice(Phase - 1))
@@ -655,8 +652,7 @@ Public Class FormStage
             ' and every settled row into plain Labels, so these are the boxes of the current step
             ' only.
             If TypeOf ct Is LabelEx Then
-                Dim Lbl As LabelEx = DirectCast(ct, LabelEx)
-                Labels.Add(Lbl)
+                Labels.Add(DirectCast(ct, LabelEx))
             End If
         Next
 
@@ -843,8 +839,7 @@ Public Class FormStage
 
                 For Each ct As Control In PicQuestionArea.Controls
                     If TypeOf ct Is Label Then
-                        Dim Lbl As Label = DirectCast(ct, Label)
-                        Lbl.BackColor = Color.Transparent
+                        DirectCast(ct, Label).BackColor = Color.Transparent
                     End If
                 Next
 
@@ -956,7 +951,6 @@ Public Class FormStage
             e.Graphics.TranslateTransform(0, OY)
         End If
 
-        Dim PaintData As List(Of String) = Me.AdvicePaintData
         Dim LeftMargin As Single = 10
 
         e.Graphics.Clear(SystemColors.Window)
@@ -968,7 +962,7 @@ Public Class FormStage
 
         Dim f As New Font("メイリオ", FontSize)
 
-        For Each r As String In PaintData
+        For Each r As String In AdvicePaintData
 
             Dim s() As String = r.Split(New Char() {"#"c})
             For Each t As String In s
@@ -1014,8 +1008,7 @@ Public Class FormStage
         ' The height is the y of the last item in the last record plus both font sizes and 10,
         ' scaled by 1.3. For example, y = 200 gives (200 + 11 + 22 + 10) * 1.3 = 315.9. Data.Last
         ' needs at least one record, so this is only called after advice has been added.
-        Dim Result As Single = (CSng(t(4)) + LFH + LFU + 10) * 1.3F
-        Return Result
+        Return (CSng(t(4)) + LFH + LFU + 10) * 1.3F
 
     End Function
 
@@ -1110,16 +1103,14 @@ Public Class FormStage
         Dim labels As New List(Of LabelEx)
         For Each Ct As Control In PicQuestionArea.Controls
             If TypeOf Ct Is LabelEx Then
-                Dim Lbl As LabelEx = DirectCast(Ct, LabelEx)
-                labels.Add(Lbl)
+                labels.Add(DirectCast(Ct, LabelEx))
             End If
         Next
 
         Dim Labels2 As New List(Of Label)
         For Each Ct As Control In PicQuestionArea.Controls
             If TypeOf Ct Is Label Then
-                Dim Lbl As Label = DirectCast(Ct, Label)
-                Labels2.Add(Lbl)
+                Labels2.Add(DirectCast(Ct, Label))
             End If
         Next
 
@@ -1127,10 +1118,6 @@ Public Class FormStage
         ' tag, so the settled row keeps its look. Only LabelEx controls are read by Judge and
         ' wired to the key pad, so after this only the next row's boxes can take input.
         For Each Lbl In labels
-            Dim xy As Point = Lbl.Location
-            Dim wh As Size = Lbl.Size
-            Dim Txt As String = Lbl.Text
-
             Dim lb As New Label '表示領域
             PicQuestionArea.Controls.Add(lb)
 
@@ -1138,11 +1125,11 @@ Public Class FormStage
                 .Name = Lbl.Name
                 .AutoSize = False
                 .BorderStyle = BorderStyle.None
-                .Location = xy
-                .Size = wh
+                .Location = Lbl.Location
+                .Size = Lbl.Size
                 .TextAlign = ContentAlignment.MiddleCenter
-                .Font = New Font("メイリオ", 15)
-                .Text = Txt
+                .Font = NFnt
+                .Text = Lbl.Text
                 .Tag = Lbl.Tag
             End With
         Next
@@ -1172,8 +1159,7 @@ Public Class FormStage
         Dim Labels As New List(Of Label)
         For Each Ct As Control In PicQuestionArea.Controls
             If TypeOf Ct Is Label AndAlso Ct.Tag IsNot "Useless" Then
-                Dim Lbl As Label = DirectCast(Ct, Label)
-                Labels.Add(Lbl)
+                Labels.Add(DirectCast(Ct, Label))
             End If
         Next
 
