@@ -21,10 +21,6 @@ Public Class GetQues4
         Dim Size1 As Integer = 1
         Dim Size2 As Integer
         Dim Size3 As Integer
-        Dim Q_Size1 As Integer
-        Dim Q_Size2 As Integer
-        Dim Q_Size3 As Integer
-        Dim Q As String
         Do While Size1 <= 8
 
             Size2 = 3
@@ -33,18 +29,13 @@ Public Class GetQues4
                 Size3 = 3
                 Do While Size3 <= 8
 
-                    Q_Size1 = Size1
-                    Q_Size2 = Size2
-                    Q_Size3 = Size3
-
                     ' The loops reach 8, but the tests below 8 drop it. a < b keeps the fraction
                     ' proper, and a coprime with both b and c means nothing can be reduced: 2/5÷3
                     ' passes, 2/5÷4 does not.
-                    If Q_Size1 < 8 AndAlso Q_Size3 < 8 AndAlso Q_Size1 < Q_Size2 AndAlso
-                    GCD(Q_Size1, Q_Size2) = 1 AndAlso
-                    GCD(Q_Size1, Q_Size3) = 1 Then
-                        Q = Q_Size1 & "/" & Q_Size2 & "÷" & Q_Size3
-                        ListAll.Add(Q)
+                    If Size1 < 8 AndAlso Size3 < 8 AndAlso Size1 < Size2 AndAlso
+                    GCD(Size1, Size2) = 1 AndAlso
+                    GCD(Size1, Size3) = 1 Then
+                        ListAll.Add(Size1 & "/" & Size2 & "÷" & Size3)
                     End If
 
                     Size3 += 1
@@ -88,12 +79,9 @@ Public Class GetQues4
     End Function
 
     Public Function LCM(ByVal N1 As Integer, ByVal N2 As Integer) As Integer
-        Dim ret As Integer
         ' The product is formed before dividing, so large inputs overflow, and two zeros make the
         ' division throw. Example: LCM(4, 6) = 24 \ 2 = 12.
-        ret = Math.Abs(N1 * N2 \ GCD(N1, N2))
-
-        Return ret
+        Return Math.Abs(N1 * N2 \ GCD(N1, N2))
     End Function
 
 End Class
@@ -114,10 +102,10 @@ Public Class GetQues3
     End Function
 
     Private Sub GetQues()
-        Dim random1 As New Random()
+        Dim random As New Random()
         Dim ListAll As New List(Of String)
         Dim ListTemp As New List(Of String)
-        Dim random3 As Integer
+        Dim num As Integer
 
         ' Each entry is "denominator%multiplier".
         ListAll.Add("3%12")
@@ -126,28 +114,28 @@ Public Class GetQues3
         ListAll.Add("8%24")
         ListAll.Add("25%100")
 
-        Dim Dwk() As String
-        Dim Dwk1 As Integer
-        Dim Dwk2 As Integer
-        Dim Dwk3 As Integer
+        Dim Pair() As String
+        Dim Deno As Integer
+        Dim Multiplier As Integer
+        Dim Nume As Integer
 
         For i = 0 To 4
-            Dwk = ListAll(i).Split("%"c)
-            Dwk1 = Dwk(0)
-            Dwk2 = Dwk(1)
-            ' Dwk3 starts at 0 and GCD(0, d) is d, so the first pass always draws. Later passes
+            Pair = ListAll(i).Split("%"c)
+            Deno = Pair(0)
+            Multiplier = Pair(1)
+            ' Nume starts at 0 and GCD(0, d) is d, so the first pass always draws. Later passes
             ' keep the previous numerator when it is already coprime with the new denominator. The
             ' numerator may exceed the denominator.
-            Do While Not (GCD(Dwk3, Dwk1) = 1)
-                Dwk3 = random1.Next(1, 10)
+            Do While Not (GCD(Nume, Deno) = 1)
+                Nume = random.Next(1, 10)
             Loop
-            Question.Add(Dwk3 & "/" & Dwk1 & "×" & Dwk2)
+            Question.Add(Nume & "/" & Deno & "×" & Multiplier)
         Next
 
         For i = 0 To 3
-            random3 = random1.Next(0, 5 - i)
-            ListTemp.Add(Question(random3))
-            Question.RemoveAt(random3)
+            num = random.Next(0, 5 - i)
+            ListTemp.Add(Question(num))
+            Question.RemoveAt(num)
         Next
 
         ' Four items have been moved, so exactly one remains here.
@@ -173,10 +161,7 @@ Public Class GetQues3
     End Function
 
     Public Function LCM(ByVal N1 As Integer, ByVal N2 As Integer) As Integer
-        Dim ret As Integer
-        ret = Math.Abs(N1 * N2 \ GCD(N1, N2))
-
-        Return ret
+        Return Math.Abs(N1 * N2 \ GCD(N1, N2))
     End Function
 
 End Class
@@ -206,10 +191,6 @@ Public Class GetQues2
         Dim Size2 As Integer
         Dim Size3 As Integer
 
-        Dim Q_Size1 As Integer
-        Dim Q_Size2 As Integer
-        Dim Q_Size3 As Integer
-
         Do While Size1 <= 9
 
             Size2 = 2
@@ -218,17 +199,13 @@ Public Class GetQues2
                 Size3 = 2
                 Do While Size3 <= 5
 
-                    Q_Size1 = Size1
-                    Q_Size2 = Size2
-                    Q_Size3 = Size3
-
                     ' A denominator of 2 never passes, because 2 and 4 are multiples of it and 3
                     ' and 5 are coprime with it.
-                    If GCD(Q_Size1, Q_Size2) = 1 And
-                    Not GCD(Q_Size2, Q_Size3) = 1 AndAlso
-                    Not GCD(Q_Size2, Q_Size3) = Q_Size2 Then
+                    If GCD(Size1, Size2) = 1 And
+                    Not GCD(Size2, Size3) = 1 AndAlso
+                    Not GCD(Size2, Size3) = Size2 Then
 
-                        ListAll.Add(Q_Size1 & "/" & Q_Size2 & "×" & Q_Size3)
+                        ListAll.Add(Size1 & "/" & Size2 & "×" & Size3)
                     End If
 
                     Size3 += 1
@@ -264,10 +241,7 @@ Public Class GetQues2
     End Function
 
     Public Function LCM(ByVal N1 As Integer, ByVal N2 As Integer) As Integer
-        Dim ret As Integer
-        ret = Math.Abs(N1 * N2 \ GCD(N1, N2))
-
-        Return ret
+        Return Math.Abs(N1 * N2 \ GCD(N1, N2))
     End Function
 End Class
 
@@ -296,10 +270,6 @@ Public Class GetQues1
         Dim Size2 As Integer
         Dim Size3 As Integer
 
-        Dim Q_Size1 As Integer
-        Dim Q_Size2 As Integer
-        Dim Q_Size3 As Integer
-
         Do While Size1 <= 9
 
             Size2 = 2
@@ -308,12 +278,8 @@ Public Class GetQues1
                 Size3 = 2
                 Do While Size3 <= 5
 
-                    Q_Size1 = Size1
-                    Q_Size2 = Size2
-                    Q_Size3 = Size3
-
-                    If GCD(Q_Size1, Q_Size2) = 1 And GCD(Q_Size2, Q_Size3) = 1 Then
-                        ListAll.Add(Q_Size1 & "/" & Q_Size2 & "×" & Q_Size3)
+                    If GCD(Size1, Size2) = 1 And GCD(Size2, Size3) = 1 Then
+                        ListAll.Add(Size1 & "/" & Size2 & "×" & Size3)
                     End If
 
                     Size3 += 1
@@ -352,9 +318,6 @@ Public Class GetQues1
 
     'LCM = 最小公倍数
     Public Function LCM(ByVal N1 As Integer, ByVal N2 As Integer) As Integer
-        Dim ret As Integer
-        ret = Math.Abs(N1 * N2 \ GCD(N1, N2))
-
-        Return ret
+        Return Math.Abs(N1 * N2 \ GCD(N1, N2))
     End Function
 End Class

@@ -16,13 +16,9 @@ Public Class GetQues5
         Dim BasicQB As New List(Of String)
         Dim Extend As New List(Of String)
 
-        For N1 As Integer = 1 To 80
-            For D1 As Integer = 3 To 25
-                For D2 As Integer = 3 To 100
-                    Dim LD As Integer = N1
-                    Dim MD As Integer = D1
-                    Dim RD As Integer = D2
-
+        For LD As Integer = 1 To 80
+            For MD As Integer = 3 To 25
+                For RD As Integer = 3 To 100
 
                     ' Set A holds fractions in lowest terms whose numerator shares a factor with
                     ' the divisor, so the answer can be cancelled before multiplying.
@@ -30,8 +26,7 @@ Public Class GetQues5
                                 GCD(LD, MD) = 1 AndAlso _
                                 GCD(LD, RD) <> 1 AndAlso _
                                 MD * RD \ GCD(LD, RD) <> 1 Then
-                        Dim TmpL As String = LD & "/" & MD & "÷" & RD
-                        BasicQA.Add(TmpL)
+                        BasicQA.Add(LD & "/" & MD & "÷" & RD)
                     End If
 
                     ' Set B has denominator 25 and a divisor that leaves 2 after cancelling, so
@@ -39,8 +34,7 @@ Public Class GetQues5
                     If MD = 25 AndAlso LD < 25 AndAlso _
                                 GCD(LD, MD) = 1 AndAlso _
                                 RD \ GCD(LD, RD) = 2 Then
-                        Dim TmpB As String = LD & "/" & MD & "÷" & RD
-                        BasicQB.Add(TmpB)
+                        BasicQB.Add(LD & "/" & MD & "÷" & RD)
                     End If
 
                     ' The divisor is 100 and the fraction is in lowest terms. Example: 20/3 ÷ 100
@@ -49,8 +43,7 @@ Public Class GetQues5
                                 MD < 10 AndAlso _
                                 GCD(LD, MD) = 1 AndAlso _
                                 RD = 100 Then
-                        Dim TmpE As String = LD & "/" & MD & "÷" & RD
-                        Extend.Add(TmpE)
+                        Extend.Add(LD & "/" & MD & "÷" & RD)
                     End If
 
                 Next
