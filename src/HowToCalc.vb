@@ -131,10 +131,10 @@ Public Class HowToCalc
 
             Advice.Add("分子と分母の整数を約分します。" & vbCr & "[ó8ð]/[3×ó6ð]=[4]/[3×3]")
 
-            Dim GCDReplsult As Integer
-            GCDReplsult = GCD(First_Top, Second)
-            First_Top \= GCDReplsult
-            Second \= GCDReplsult
+            Dim GCDResult As Integer
+            GCDResult = GCD(First_Top, Second)
+            First_Top \= GCDResult
+            Second \= GCDResult
 
             Formula = "[" & First_Top & "]/[" & First_Bottom & "×" & Second & "]"
             RightAnswer.Add(Formula)
@@ -164,9 +164,6 @@ Public Class HowToCalc
 
     'LCM = 最小公倍数
     Public Function LCM(ByVal N1 As Integer, ByVal N2 As Integer) As Integer
-        Dim ret As Integer
-        ret = Math.Abs(N1 * N2 \ GCD(N1, N2))
-
-        Return ret
+        Return Math.Abs(N1 * N2 \ GCD(N1, N2))
     End Function
 End Class
