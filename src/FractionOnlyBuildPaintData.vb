@@ -46,9 +46,9 @@ Public Class FractionOnlyBuildPaintData
     Private StartWriting As Boolean
     Private EqLX As Single = 0.0
 
-    Public Sub New(ByVal Sentece As List(Of String))
+    Public Sub New(ByVal Sentence As List(Of String))
 
-        BuildPaintData(Sentece)
+        BuildPaintData(Sentence)
 
     End Sub
 
@@ -58,15 +58,13 @@ Public Class FractionOnlyBuildPaintData
 
     Private Sub BuildPaintData(ByVal Sentence As List(Of String))
 
-        Dim NewS As New List(Of String)
         ' Each CR-separated piece becomes its own row.
-        NewS = CutInVbCr(Sentence)
-        Sentence = NewS
+        Sentence = CutInVbCr(Sentence)
 
         '-----------------------------------------------------------------------------
         'ここで分数に角カッコをかぶせている-----------------------------------------------
         '-----------------------------------------------------------------------------
-        NewS = New List(Of String)
+        Dim NewS As New List(Of String)
         For Each s As String In Sentence
 
             ' Only lines with "/" are bracketed; InsertData requires every "/" to sit between "["
@@ -188,7 +186,7 @@ Public Class FractionOnlyBuildPaintData
         Dim TmpLine As String
         Dim Col As String '黒色
         Dim xL As Single 'Left margine
-        Dim Sng As Single '一時記憶
+        Dim FractionX As Single '一時記憶
 
         ' The first line goes to y 10, or to 21 when it holds a fraction so that its numerator
         ' still lands at 10. A later fraction line moves 33: LFU plus LFH of room for its
@@ -230,7 +228,7 @@ Public Class FractionOnlyBuildPaintData
             InsertPosition = Line.IndexOf("/")
             S = Line.LastIndexOf("[", InsertPosition)
             E = Line.IndexOf("]", InsertPosition)
-            Dim Topfire As String = Line.Substring(S, E - S + 1)
+            Dim Fraction As String = Line.Substring(S, E - S + 1)
             Dim Left As String = Line.Substring(0, S)
             Dim Right As String = Line.Substring(E + 1)
 
@@ -241,26 +239,26 @@ Public Class FractionOnlyBuildPaintData
             TmpLine += InsertBasicData(Left, Col, xL, YL)
             ' The x where this fraction begins; numerator, bar and denominator are all placed from
             ' it.
-            Sng = xL
+            FractionX = xL
 
-            Dim LefBracket As Integer = Topfire.IndexOf("[")
-            Dim Slash As Integer = Topfire.IndexOf("/")
-            Dim LeftLine As String = Topfire.Substring(LefBracket + 1, Slash - LefBracket - 1)
+            Dim LefBracket As Integer = Fraction.IndexOf("[")
+            Dim Slash As Integer = Fraction.IndexOf("/")
+            Dim LeftLine As String = Fraction.Substring(LefBracket + 1, Slash - LefBracket - 1)
             ' Colour markers and braces take no width, so they do not count toward the bar length.
             Dim Pttn As New System.Text.RegularExpressions.Regex("[ðñòóôõ{}]")
             Dim LeftWidth As String = Pttn.Replace(LeftLine, "")
 
-            LefBracket = Topfire.IndexOf("/", LefBracket)
-            Slash = Topfire.IndexOf("]", LefBracket)
-            Dim FstTmp As String = Topfire.Substring(LefBracket + 1, Slash - LefBracket - 1)
-            Dim RightWidth As String = Pttn.Replace(FstTmp, "")
+            LefBracket = Fraction.IndexOf("/", LefBracket)
+            Slash = Fraction.IndexOf("]", LefBracket)
+            Dim RightLine As String = Fraction.Substring(LefBracket + 1, Slash - LefBracket - 1)
+            Dim RightWidth As String = Pttn.Replace(RightLine, "")
             ' The bar has as many middle pieces as the longer part has characters, plus an end
             ' piece on each side: "12" over "5" gives "╶──╴".
-            Dim FstLong As String = MBar.PadRight(System.Math.Max(LeftWidth.Length, RightWidth.Length), CChar(MBar))
-            FstLong = LBar & FstLong & RBar
-            Dim WidthPosition() As Single = FractionXLocation(Topfire)
+            Dim Bar As String = MBar.PadRight(System.Math.Max(LeftWidth.Length, RightWidth.Length), CChar(MBar))
+            Bar = LBar & Bar & RBar
+            Dim WidthPosition() As Single = FractionXLocation(Fraction)
             ' Centres the numerator in the fraction's width, shifted 4 left like the bar.
-            xL = Sng + WidthPosition(0)
+            xL = FractionX + WidthPosition(0)
             xL -= 4
 
             '-----------------------------------------------------------------------------
@@ -279,29 +277,29 @@ Public Class FractionOnlyBuildPaintData
             'ここで中段が書き込まれる-----------------------------------------------------
             '-----------------------------------------------------------------------------
             LongL = " " & LongL & " "
-            xL = Sng - 4
+            xL = FractionX - 4
             Dim i As Integer = 0
-            For Each C As String In FstLong
+            For Each C As String In Bar
                 TmpLine += C & "@"
                 TmpLine += MeF & "@"
                 TmpLine += Col & "@"
-                TmpLine += (xL).ToString() & "@"
+                TmpLine += xL.ToString() & "@"
                 TmpLine += YL.ToString() & "#"
                 Dim Moji As String = LongL.Substring(i, 1)
                 xL += Pitch(Moji)
                 i += 1
             Next
-            Dim tmpSng As Single = xL
+            Dim BarEndX As Single = xL
 
             '-----------------------------------------------------------------------------
             'ここで下の段が書き込まれる---------------------------------------------------
             '-----------------------------------------------------------------------------
-            xL = Sng + WidthPosition(1) 'Placement of Right
+            xL = FractionX + WidthPosition(1) 'Placement of Right
             xL -= 4
-            TmpLine += InsertBasicData(FstTmp, Col, xL, YL + LFH)
+            TmpLine += InsertBasicData(RightLine, Col, xL, YL + LFH)
 
             ' Text after the fraction starts 8 past the bar's end.
-            xL = tmpSng + 8
+            xL = BarEndX + 8
             Line = Right
 
             If Not Line.Contains("/") Then
@@ -324,9 +322,9 @@ Public Class FractionOnlyBuildPaintData
             ' Remembers the x of this line's first "=" (field 3 of its record) for later "$" and
             ' "?" lines. Lines without "=" keep the previous value.
             Dim Mae As String() = TmpLine.Split("#"c)
-            Dim IsCtains As Integer = Array.FindIndex(Mae,
+            Dim EqIndex As Integer = Array.FindIndex(Mae,
                             Function(t As String) t.Contains("="))
-            Dim Ato As String() = Mae(IsCtains).Split("@"c)
+            Dim Ato As String() = Mae(EqIndex).Split("@"c)
             EqLX = CSng(Ato(3))
         End If
         Return TmpLine
@@ -341,7 +339,6 @@ Public Class FractionOnlyBuildPaintData
                                     ByRef xL As Single, ByVal YL As Single) As String
 
         Dim Basic As String = ""
-        Dim Mjver As String = ""
         For Each Moji As String In Line
             Dim Temp As String = SelectColor(Moji)
             If {Blk, Gry, Blu, Red, Grn, Yel}.Any(Function(t) t = Temp) Then
@@ -358,8 +355,7 @@ Public Class FractionOnlyBuildPaintData
                 Else
                     Basic += Moji & "@"
                 End If
-                Mjver = MeF
-                Basic += Mjver & "@"
+                Basic += MeF & "@"
                 Basic += Col & "@"
                 Basic += xL.ToString & "@"
                 Basic += YL.ToString() & "#"
