@@ -29,7 +29,7 @@ Partial Class FormMain
         Me.成績RTSMI = New System.Windows.Forms.ToolStripMenuItem()
         Me.今までの成績RTSMI = New System.Windows.Forms.ToolStripMenuItem()
         Me.成績のクリアCTSMI = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.設定STSMI = New System.Windows.Forms.ToolStripMenuItem()
         Me.正誤音STSMI = New System.Windows.Forms.ToolStripMenuItem()
         Me.丸付けMTSMI = New System.Windows.Forms.ToolStripMenuItem()
         Me.ヘルプHTSMI = New System.Windows.Forms.ToolStripMenuItem()
@@ -41,7 +41,7 @@ Partial Class FormMain
         'MenuStrip1
         '
         Me.MenuStrip1.ImageScalingSize = New System.Drawing.Size(24, 24)
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ファイルFTSMI, Me.成績RTSMI, Me.ToolStripMenuItem1, Me.ヘルプHTSMI})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ファイルFTSMI, Me.成績RTSMI, Me.設定STSMI, Me.ヘルプHTSMI})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Padding = New System.Windows.Forms.Padding(4, 1, 0, 1)
@@ -81,12 +81,12 @@ Partial Class FormMain
         Me.成績のクリアCTSMI.Size = New System.Drawing.Size(154, 22)
         Me.成績のクリアCTSMI.Text = "成績のクリア(&C)"
         '
-        'ToolStripMenuItem1
+        '設定STSMI
         '
-        Me.ToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.正誤音STSMI, Me.丸付けMTSMI})
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(57, 22)
-        Me.ToolStripMenuItem1.Text = "設定(&S)"
+        Me.設定STSMI.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.正誤音STSMI, Me.丸付けMTSMI})
+        Me.設定STSMI.Name = "設定STSMI"
+        Me.設定STSMI.Size = New System.Drawing.Size(57, 22)
+        Me.設定STSMI.Text = "設定(&S)"
         '
         '正誤音STSMI
         '
@@ -144,7 +144,7 @@ Partial Class FormMain
     Friend WithEvents ヘルプHTSMI As ToolStripMenuItem
     Friend WithEvents 操作説明MTSMI As ToolStripMenuItem
     Friend WithEvents バージョン情報ATSMI As ToolStripMenuItem
-    Friend WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents 設定STSMI As ToolStripMenuItem
     Friend WithEvents 正誤音STSMI As ToolStripMenuItem
     Friend WithEvents 丸付けMTSMI As ToolStripMenuItem
 End Class

@@ -276,12 +276,12 @@ Public Class FormMain
         File.Delete(Application.StartupPath + "\Parts\result.txt")                        'ファイルを消す
         File.Delete(Application.StartupPath + "\Parts\ChallengeTimes.txt")                'ファイルを消す
         'チャレンジした回数のリセット（新たなチャレンジした回数ファイルを作る）
-        Dim KeySP As Integer
+        Dim I As Integer
         ' Writes one "n,0" row per stage in stage order, which the loader reads back by row
         ' position.
         Dim NewCTff As New StreamWriter(Application.StartupPath + "\Parts\ChallengeTimes.txt", False, Encoding.GetEncoding("shift_jis"))
-        For KeySP = 0 To ChallengeTimes.Length - 1
-          NewCTff.WriteLine((KeySP + 1).ToString + ",0")                                  'ファイルにチャレンジした回数を書き込む
+        For I = 0 To ChallengeTimes.Length - 1
+          NewCTff.WriteLine((I + 1).ToString + ",0")                                  'ファイルにチャレンジした回数を書き込む
         Next
         NewCTff.Close()
         'チャレンジした回数を全てリセット
@@ -293,8 +293,7 @@ Public Class FormMain
   End Sub
 
   Private Sub 操作説明MTSMI_Click(sender As Object, e As EventArgs) Handles 操作説明MTSMI.Click
-    Dim BrowserAPP As Process
-    BrowserAPP = Process.Start(Application.StartupPath + "\Parts\操作説明書\index.html")
+    Process.Start(Application.StartupPath + "\Parts\操作説明書\index.html")
   End Sub
 
   Private Sub バージョン情報ATSMI_Click(sender As Object, e As EventArgs) Handles バージョン情報ATSMI.Click
@@ -304,7 +303,7 @@ Public Class FormMain
     End With
   End Sub
 
-  Private Sub 正誤音を出すSToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 正誤音STSMI.Click
+  Private Sub 正誤音STSMI_Click(sender As Object, e As EventArgs) Handles 正誤音STSMI.Click
     ' The menu item does not toggle itself, so the handler flips Checked, the field and the
     ' setting together.
     If Me.正誤音STSMI.Checked Then
@@ -318,7 +317,7 @@ Public Class FormMain
     End If
   End Sub
 
-  Private Sub 丸付けをするMToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 丸付けMTSMI.Click
+  Private Sub 丸付けMTSMI_Click(sender As Object, e As EventArgs) Handles 丸付けMTSMI.Click
     If Me.丸付けMTSMI.Checked Then
       Marutsuke = False
       My.Settings.Marutsuke = False
