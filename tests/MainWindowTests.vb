@@ -1,5 +1,5 @@
 ''' <summary>
-''' The main window's jobs: start, the 設定, ファイル, 成績 and ヘルプ menus.
+''' What the main window does at start and through its 設定, ファイル, 成績 and ヘルプ menus.
 ''' </summary>
 Public Class MainWindowTests
     Private Shared Function Marks(Main As FormMain) As String()
